@@ -24,6 +24,21 @@ Partial Public Class Procedura_guidata
     ''' </summary>
     Private stato As Integer
     Private offline As Boolean
+    ' Settings file section and keys of a saved configuration (set in New).
+    Private sezMain, KeySampleNr, KeyMode, KeySenseInt, KeyNoNcOut, KeyOutMode, KeyInOutSelect, KeySenseRatio, KeyCellFullScale, KeyKnownWeight As String
+    Private KeyMaxShortWeight, KeyMinShortWeight, KeyThreshold, KeyDWeight, KeyDTime, KeyADCSpeed, KeyHysteresis, keyCANAddr, keyCANBaud, KeyMeasureUnit As String
+    Private wkdir As String
+    Private tabs() As TabPage
+    ' Firmware read from register 1 by checkConnected.
+    Private fw As Integer
+    ' Automatic search state (btnRicercaAut_Click, Timer3_Tick).
+    Private ricautComs() As String
+    Private ricautIndCom, ricautAddr, ricautBaud, ricautParity As Integer
+    Private ra_values() As String
+    Private ra_index, ra_addr, ra_addr_max, ra_total, ra_tent As Integer
+    Private ra_newAddr As Boolean
+    Private VALIs() As Integer
+    Private dimVALIS As Integer
 
     Friend WithEvents pBar1 As System.Windows.Forms.ProgressBar
 

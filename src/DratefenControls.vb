@@ -1,0 +1,16 @@
+' The program's own control types that the designer fields use, on the WinForms controls.
+Public Class DratefenTabControl
+    Inherits TabControl
+End Class
+
+Public Class DratefenTabPage
+    Inherits TabPage
+End Class
+
+Public Class DratefenGroupBox
+    Inherits GroupBox
+End Class
+
+Public Class DratefenTrackBar
+    Inherits TrackBar
+End Class
