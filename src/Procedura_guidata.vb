@@ -462,7 +462,7 @@ Partial Public Class Procedura_guidata
         ElseIf stato = 6 Then
             stato = 15
             btnAvanti.Enabled = True
-            btnIndietro.Enabled = False
+            btnIndietro.Enabled = True
         ElseIf stato = 15 Then
             stato = 12
             stato12()

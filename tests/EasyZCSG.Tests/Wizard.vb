@@ -25,6 +25,8 @@ Module Wizard
     ' A new main window shown on the welcome page, with its settings under a home folder of its own.
     Public Function Open(Optional ByVal home As String = Nothing) As Procedura_guidata
         Environment.SetEnvironmentVariable("HOME", If(home, NewFolder()))
+        ' The test host is not the program: default.zcsg lies beside the program's assembly.
+        Procedura_guidata.default_ini = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "default.zcsg")
         Shown.Clear()
         Answers.Clear()
         Clicker.Start()
