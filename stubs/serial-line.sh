@@ -9,12 +9,12 @@ here=$(cd "$(dirname "$0")" && pwd)
 work=$(mktemp -d)
 export MONO_CONFIG=$work/mono-config DEVICE_LINE=$work/device DEVICE_EXE=$here/device/bin/Debug/net48/device.exe
 dotnet build -nologo -v q "$here/device/device.vbproj" >/dev/null
-entries=""
+# set_signal comes first: Mono resolves the functions it does not list with the dll of the last entry.
+entries="<dllentry dll=\"libc.so.6\" name=\"set_signal\" target=\"abs\"/>"
 for f in open_serial read_serial poll_serial write_serial close_serial set_attributes get_bytes_in_buffer \
          discard_buffer get_signals breakprop is_baud_rate_legal; do
     entries="$entries<dllentry dll=\"libMonoPosixHelper.so\" name=\"$f\" target=\"$f\"/>"
 done
-entries="$entries<dllentry dll=\"libc.so.6\" name=\"set_signal\" target=\"abs\"/>"
 sed "s#\(<dllmap dll=\"MonoPosixHelper\" [^>]*\) />#\1>$entries</dllmap>#" /etc/mono/config > "$MONO_CONFIG"
 socat pty,raw,echo=0,link=/dev/ttyUSB0 "pty,raw,echo=0,link=$DEVICE_LINE" &
 pids=$!
