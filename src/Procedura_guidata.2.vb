@@ -661,7 +661,7 @@ Partial Public Class Procedura_guidata
         Me.UpdateStyles()
     End Sub
 
-    Private Sub ToolStripMenuItem1_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ToolStripMenuItem1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripMenuItem1.Click
         wkdir = clsINI.INI_LEGGI(inifile, sezGenerale, keyWkDir, "")
         Dim fbd As New FolderBrowserDialog()
         fbd.Description = My.Resources.WorkDir

@@ -598,7 +598,7 @@ Partial Public Class Procedura_guidata
 
     End Sub
 
-    Private Sub btnSaveCfgFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnSaveCfgFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSaveCfgFile.Click
         Try
             Dim saveFileDialog1 As New SaveFileDialog()
 

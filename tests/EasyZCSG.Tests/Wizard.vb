@@ -22,9 +22,12 @@ Module Wizard
         Next
     End Sub
 
-    ' A new main window shown on the welcome page, with its settings under a home folder of its own.
-    Public Function Open(Optional ByVal home As String = Nothing) As Procedura_guidata
-        Environment.SetEnvironmentVariable("HOME", If(home, NewFolder()))
+    ' The settings ini: the README's test command gives the test process a home folder of its own.
+    Public ReadOnly Ini As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "Dratefen", "Easy_ZC_SG", "Easy_ZC_SG.ini")
+
+    ' A new main window shown on the welcome page; its settings are new unless kept from the window before.
+    Public Function Open(Optional ByVal keep As Boolean = False) As Procedura_guidata
+        If Not keep Then File.Delete(Ini)
         ' The test host is not the program: default.zcsg lies beside the program's assembly.
         Procedura_guidata.default_ini = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "default.zcsg")
         Shown.Clear()
