@@ -1,7 +1,7 @@
 ' Stand-in for the load-cell module (a device, not rebuilt): a Modbus RTU slave on the serial line named
 ' by the first argument, at the address of the second (default 1). It answers function codes 3, 6 and 16
 ' from registers 0 to 65535 held in memory, stores what is written, ignores frames for another address or
-' with a bad CRC, and prints one line per request: read or write, first register, values.
+' with a bad CRC, and prints one line per request: function code, read or write, first register, values.
 Module Device
     Private ReadOnly regs(65535) As Integer
 
@@ -80,7 +80,7 @@ Module Device
             Next
         End If
         If code <> 3 Then values.CopyTo(regs, start)
-        Console.WriteLine("{0} {1}: {2}", If(code = 3, "read", "write"), start, String.Join(" ", values))
+        Console.WriteLine("{0} {1} {2}: {3}", code, If(code = 3, "read", "write"), start, String.Join(" ", values))
         Console.Out.Flush()
         Controlli.clsModbus.AddCrc(reply)
         Return reply

@@ -16,11 +16,6 @@ Public Class FileTests
         Return folder
     End Function
 
-    Private Shared Sub Offline(ByVal w As Procedura_guidata)
-        w.btnAvanti.PerformClick()
-        w.btnOffline.PerformClick()
-    End Sub
-
     <Fact>
     Public Sub SavedConfigurationLoadsBackFromTheWorkingFolderKept()
         Dim folder As String = NewFolder()

@@ -26,9 +26,10 @@ Module LoadCellModule
         End If
     End Sub
 
+    ' Whether the module answered the request, as "write 306: 49594" (its line, after the function code).
     Public Function Received(ByVal request As String) As Boolean
         SyncLock Requests
-            Return Requests.Contains(request)
+            Return Requests.Any(Function(r) r.EndsWith(" " & request))
         End SyncLock
     End Function
 

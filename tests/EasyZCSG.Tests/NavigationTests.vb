@@ -31,8 +31,7 @@ Public Class NavigationTests
     <Fact>
     Public Sub ModeAndOutputChoicesEnableTheirGroups()
         Dim w As Procedura_guidata = Open()
-        w.btnAvanti.PerformClick()
-        w.btnOffline.PerformClick()
+        Offline(w)
         w.btnNuovaCfg.PerformClick()
         Assert.True(w.DratefenGroupBoxCellFullScale.Enabled)
         Assert.False(w.GroupBoxKnownWeight.Enabled)

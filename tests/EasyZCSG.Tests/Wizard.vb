@@ -55,6 +55,12 @@ Module Wizard
         Loop
     End Sub
 
+    ' From the welcome page to the configuration menu (page 7), offline.
+    Public Sub Offline(ByVal w As Procedura_guidata)
+        w.btnAvanti.PerformClick()
+        w.btnOffline.PerformClick()
+    End Sub
+
     Public Function Page(ByVal w As Procedura_guidata) As TabPage
         Return w.TabControl1.TabPages(0)
     End Function
