@@ -4,6 +4,8 @@ Public Class NavigationTests
         Dim w As Procedura_guidata = Open()
         w.btnAvanti.PerformClick()
         Assert.Same(w.TabPage30, Page(w))
+        ' A user's click leaves the button focused while its page is taken away.
+        Assert.True(w.btnOffline.Focus())
         w.btnOffline.PerformClick()
         Assert.Same(w.TabPage27, Page(w))
         Assert.False(w.btnTestCfg.Enabled)
