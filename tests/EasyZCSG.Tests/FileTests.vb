@@ -68,6 +68,11 @@ Public Class FileTests
         Choose(file, AddressOf w.btnLoadFile.PerformClick)
         Assert.Equal("Error loading the configuration file.", Shown.First())
         Assert.Same(w.TabPage28, Page(w))
+        ' A whole file loads, and Change configuration takes it to the load-cell page.
+        Choose(Procedura_guidata.default_ini, AddressOf w.btnLoadFile.PerformClick)
+        w.btnChangeCfg.PerformClick()
+        Assert.Same(w.TabPage7, Page(w))
+        Assert.False(w.GroupBoxKnownWeight.Enabled)
         w.Dispose()
     End Sub
 End Class

@@ -108,6 +108,12 @@ Public Class ModuleTests
         w.btnSendStrum.PerformClick()
         Assert.Equal("Configuration sent to the instrument.", Shown.Last())
         WaitFor(Function() Received("write 310: 1 7 1 1 1") AndAlso Received("write 329: 100 82 128") AndAlso Received("write 10: 1 3"))
+        StopModule()
+        w.btnIndietro.PerformClick()
+        Assert.Same(w.TabPage28, Page(w))
+        w.btnLoadStrum.PerformClick()
+        Assert.Equal("Error reading the configuration from the instrument.", Shown.Last())
+        Assert.Same(w.TabPage30, Page(w))
         w.Dispose()
     End Sub
 
