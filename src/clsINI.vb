@@ -9,9 +9,9 @@ Public Class clsINI
         Dim inSection As Boolean = False
         For Each line As String In IO.File.ReadAllLines(file)
             Dim l As String = line.Trim()
-            If l.StartsWith("[") AndAlso l.EndsWith("]") Then
-                inSection = String.Equals(l.Substring(1, l.Length - 2).Trim(), section, StringComparison.OrdinalIgnoreCase)
-            ElseIf inSection AndAlso l.Contains("=") AndAlso String.Equals(l.Substring(0, l.IndexOf("=")).Trim(), key, StringComparison.OrdinalIgnoreCase) Then
+            If IsSection(l) Then
+                inSection = IsSection(l, section)
+            ElseIf inSection AndAlso IsKey(l, key) Then
                 Return l.Substring(l.IndexOf("=") + 1).Trim()
             End If
         Next
@@ -26,20 +26,20 @@ Public Class clsINI
         Else
             IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(IO.Path.GetFullPath(file)))
         End If
+        ' Where a new key goes: after the last line of the section that is not blank.
         Dim sectionEnd As Integer = -1
         Dim inSection As Boolean = False
         For i As Integer = 0 To lines.Count - 1
             Dim l As String = lines(i).Trim()
-            If l.StartsWith("[") AndAlso l.EndsWith("]") Then
-                inSection = String.Equals(l.Substring(1, l.Length - 2).Trim(), section, StringComparison.OrdinalIgnoreCase)
+            If IsSection(l) Then
+                inSection = IsSection(l, section)
                 If inSection Then sectionEnd = i + 1
-            ElseIf inSection Then
-                If l.Contains("=") AndAlso String.Equals(l.Substring(0, l.IndexOf("=")).Trim(), key, StringComparison.OrdinalIgnoreCase) Then
-                    lines(i) = key & "=" & value
-                    IO.File.WriteAllLines(file, lines)
-                    Return
-                End If
-                If l <> "" Then sectionEnd = i + 1
+            ElseIf inSection AndAlso IsKey(l, key) Then
+                lines(i) = key & "=" & value
+                IO.File.WriteAllLines(file, lines)
+                Return
+            ElseIf inSection AndAlso l <> "" Then
+                sectionEnd = i + 1
             End If
         Next
         If sectionEnd = -1 Then
@@ -49,4 +49,13 @@ Public Class clsINI
         lines.Insert(sectionEnd, key & "=" & value)
         IO.File.WriteAllLines(file, lines)
     End Sub
+
+    ' Whether the trimmed line l opens a section, or the section named, when one is given.
+    Private Shared Function IsSection(ByVal l As String, Optional ByVal section As String = Nothing) As Boolean
+        Return l.StartsWith("[") AndAlso l.EndsWith("]") AndAlso (section Is Nothing OrElse String.Equals(l.Substring(1, l.Length - 2).Trim(), section, StringComparison.OrdinalIgnoreCase))
+    End Function
+
+    Private Shared Function IsKey(ByVal l As String, ByVal key As String) As Boolean
+        Return l.Contains("=") AndAlso String.Equals(l.Substring(0, l.IndexOf("=")).Trim(), key, StringComparison.OrdinalIgnoreCase)
+    End Function
 End Class
