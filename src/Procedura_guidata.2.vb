@@ -518,8 +518,9 @@ Partial Public Class Procedura_guidata
             End If
 
             pBarReading.Value = 0
-            If mCom.Serial_isOpen = True Then
-                mCom.Serial_Close()
+            ' checkConnected leaves the port open only when the device answered; the reads use it.
+            If mCom.Serial_isOpen = False Then
+                Exit Sub
             End If
             pBarReading.Value = 20
             ProgressBarWithout.Value = 20
@@ -710,9 +711,10 @@ Partial Public Class Procedura_guidata
     Private Sub checkVersione()
         Dim ver As Version = Nothing
         Dim url As String = ""
+        Dim reader As XmlTextReader = Nothing
         Try
             Dim updateUrl As String = clsINI.INI_LEGGI(inifile, sezGenerale, keyUpdate, "")
-            Dim reader As New XmlTextReader(updateUrl)
+            reader = New XmlTextReader(updateUrl)
             ' With no resolver, DTDs and external entities named in the downloaded XML are not
             ' fetched.
             reader.XmlResolver = Nothing
@@ -750,6 +752,9 @@ Partial Public Class Procedura_guidata
                 visualizzaMsg(My.Resources.versioneAggiornata)
             End If
         Catch ex As Exception
+            If reader IsNot Nothing Then
+                reader.Close()
+            End If
             visualizzaMsgErrore(My.Resources.Aggiornamento, ex)
         End Try
     End Sub

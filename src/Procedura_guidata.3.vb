@@ -73,12 +73,12 @@ Partial Public Class Procedura_guidata
 
 
     ''' <summary>
-    ''' Rebuilds the port list while keeping the previous selection by position, not by name. If a
-    ''' port appears or disappears, the same index can point to a different port.
+    ''' Rebuilds the port list while keeping the previous selection by name, so a port that appears
+    ''' or disappears does not move the selection to another port.
     ''' </summary>
     Private Sub Timer2_action()
         Try
-            Dim idx As Integer = Me.cmbModbusCom.SelectedIndex
+            Dim sel As Object = Me.cmbModbusCom.SelectedItem
             ' Every exception here is swallowed, including one from Get_Serial, so a failed
             ' refresh leaves the list as it was or cleared.
             Dim ports() As String = mCom.Get_Serial()
@@ -91,10 +91,9 @@ Partial Public Class Procedura_guidata
             For i = 0 To ports.Length - 1
                 Me.cmbModbusCom.Items.Add(ports(i))
             Next
-            ' Items.Clear resets the selection to -1. An old index past the new list end throws,
-            ' is caught, and leaves no selection.
+            ' Items.Clear resets the selection to -1. A port that is gone leaves no selection.
             If ports.Length > 0 Then
-                Me.cmbModbusCom.SelectedIndex = idx
+                Me.cmbModbusCom.SelectedIndex = Array.IndexOf(ports, sel)
             End If
         Catch ex As Exception
 
@@ -119,7 +118,11 @@ Partial Public Class Procedura_guidata
     End Sub
     Private Sub ButtonGetTareRAM_Click(sender As System.Object, e As System.EventArgs) Handles ButtonGetTareRAM.Click
         Timer4.Stop()
-        GetTareRAM()
+        Try
+            GetTareRAM()
+        Catch ex As Exception
+            sendModbusError(ex, True)
+        End Try
         Timer4.Start()
     End Sub
     ''' <summary>
@@ -309,38 +312,62 @@ Partial Public Class Procedura_guidata
     End Sub
     Private Sub ButtonResetContatori_Click(sender As System.Object, e As System.EventArgs)
         Timer4.Stop()
-        GetTareFLASH()
+        Try
+            GetTareFLASH()
+        Catch ex As Exception
+            sendModbusError(ex, True)
+        End Try
         Timer4.Start()
     End Sub
     Private Sub Button1_Click(sender As System.Object, e As System.EventArgs)
         Timer4.Stop()
-        GetFullScaleFLASH()
+        Try
+            GetFullScaleFLASH()
+        Catch ex As Exception
+            sendModbusError(ex, True)
+        End Try
         Timer4.Start()
     End Sub
     Private Sub ButtonGetTareFLASHUNKNOWN_Click(sender As System.Object, e As System.EventArgs) Handles ButtonGetTareFLASHUNKNOWN.Click
         Timer4.Stop()
-        GetTareFLASH()
+        Try
+            GetTareFLASH()
+        Catch ex As Exception
+            sendModbusError(ex, True)
+        End Try
         Timer4.Start()
     End Sub
     Private Sub ButtonGetTareKnown_Click(sender As System.Object, e As System.EventArgs) Handles ButtonGetTareKnown.Click
         Timer4.Stop()
-        GetTareFLASH()
+        Try
+            GetTareFLASH()
+        Catch ex As Exception
+            sendModbusError(ex, True)
+        End Try
         Timer4.Start()
     End Sub
     Private Sub ButtonGetKnown_Click(sender As System.Object, e As System.EventArgs) Handles ButtonGetKnown.Click
         Timer4.Stop()
-        GetFullScaleFLASH()
+        Try
+            GetFullScaleFLASH()
+        Catch ex As Exception
+            sendModbusError(ex, True)
+        End Try
         Timer4.Start()
     End Sub
     ''' <summary>
     ''' The known weight is written before GetPesoNoto runs, so that call follows the new value.
     ''' </summary>
     Private Sub ButtonSetKnown_Click(sender As System.Object, e As System.EventArgs) Handles ButtonSetKnown.Click
-        ' Timer4 is stopped for the duration of the serial exchange. An exception from the call
-        ' skips Timer4.Start, leaving Timer4 stopped.
+        ' Timer4 is stopped for the duration of the serial exchange. A failed exchange is reported
+        ' and Timer4 starts again.
         Timer4.Stop()
-        SetKnownWeight()
-        GetPesoNoto()
+        Try
+            SetKnownWeight()
+            GetPesoNoto()
+        Catch ex As Exception
+            sendModbusError(ex, True)
+        End Try
         Timer4.Start()
     End Sub
     Private Sub ComboBoxMode_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles ComboBoxMode.SelectedIndexChanged

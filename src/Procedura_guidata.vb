@@ -200,7 +200,11 @@ Partial Public Class Procedura_guidata
         ' The timer is held while the serial port is reopened and read, so no tick runs in the
         ' middle of this.
         Timer4.Stop()
-        GetPesoNoto()
+        Try
+            GetPesoNoto()
+        Catch ex As Exception
+            rcvModbusError(ex)
+        End Try
         Timer4.Start()
 
     End Sub

@@ -40,7 +40,6 @@ Public Class clsModbus
             frame.Add(CByte(words(i) And &HFF))
         Next
         AddCrc(frame)
-        If Not serial.Serial_isOpen() Then serial.Port.Open()
         Dim port As SerialPort = serial.Port
         For attempt As Integer = 1 To Math.Max(nRetry, 1)
             port.DiscardInBuffer()

@@ -1,7 +1,7 @@
 ' Stand-in for the serial port class of the maker's Controlli library, which no registry serves:
 ' it opens the machine's serial ports through System.IO.Ports.SerialPort.
 Public Class clsSeriale
-    ' Kept after Serial_Close, so that clsModbus can reopen it with the settings of the last Serial_Open.
+    ' The port of the last Serial_Open, which clsModbus writes to and reads from.
     Friend Port As SerialPort
 
     Public Function Get_Serial() As String()
