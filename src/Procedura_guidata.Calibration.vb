@@ -382,7 +382,7 @@ Partial Public Class Procedura_guidata
     Private Sub ComboBoxOutMode_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles ComboBoxOutMode.SelectedIndexChanged
         stato5()
     End Sub
-    Private Sub Button8_Click(sender As System.Object, e As System.EventArgs) Handles ButtonCellCalibration.Click
+    Private Sub ButtonCellCalibration_Click(sender As System.Object, e As System.EventArgs) Handles ButtonCellCalibration.Click
         flag_test_configurazione = True
         ' This branch tests the mode field, while ButtonSendConfigurationAndCell tests
         ' ComboBoxMode.SelectedIndex.

@@ -688,7 +688,7 @@ Partial Public Class Procedura_guidata
         showHelp()
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonHome.Click
+    Private Sub ButtonHome_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonHome.Click
         ' All three timers are stopped so that no search or polling keeps using the serial port
         ' after returning home.
         Timer4.Stop()
