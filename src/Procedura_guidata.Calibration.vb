@@ -130,9 +130,6 @@ Partial Public Class Procedura_guidata
     ''' 306.
     ''' </summary>
     Private Sub GetTareRAM()
-        Dim serVal As Integer()
-        Dim serData As Byte()
-
         ' The port is closed first so that the baud, parity and port chosen now are applied on
         ' every call.
         If (mCom.Serial_isOpen) Then
@@ -161,20 +158,14 @@ Partial Public Class Procedura_guidata
         mRtu.Address = Me.numModbusAddr.Value
 
         mRtu.Timeout = 1000
-        serVal = New Integer() {}
-        serData = New Byte() {}
 
         ' Register 306 gets a 0 before the command value. The same write order is used in every
         ' calibration routine.
         mRtu.Write_Single_Register(306, 0)
 
-        serVal = New Integer() {&HC1BA}
-        mRtu.Write_Single_Register(306, serVal(0))
+        mRtu.Write_Single_Register(306, &HC1BA)
     End Sub
     Private Sub GetTareFLASH()
-        Dim serVal As Integer()
-        Dim serData As Byte()
-
         If (mCom.Serial_isOpen) Then
             mCom.Serial_Close()
         End If
@@ -196,29 +187,22 @@ Partial Public Class Procedura_guidata
         mRtu.Address = Me.numModbusAddr.Value
 
         mRtu.Timeout = 1000
-        serVal = New Integer() {}
-        serData = New Byte() {}
 
         ' Each command value in this sequence is preceded by a 0 write to register 306, and the
         ' sequence ends with a 0.
         mRtu.Write_Single_Register(306, 0)
 
-        serVal = New Integer() {&HC2FA}
-        mRtu.Write_Single_Register(306, serVal(0))
+        mRtu.Write_Single_Register(306, &HC2FA)
 
 
         mRtu.Write_Single_Register(306, 0)
 
-        serVal = New Integer() {&HBAB0}
-        mRtu.Write_Single_Register(306, serVal(0))
+        mRtu.Write_Single_Register(306, &HBAB0)
 
         mRtu.Write_Single_Register(306, 0)
 
     End Sub
     Private Sub GetFullScaleFLASH()
-        Dim serVal As Integer()
-        Dim serData As Byte()
-
         If (mCom.Serial_isOpen) Then
             mCom.Serial_Close()
         End If
@@ -240,31 +224,24 @@ Partial Public Class Procedura_guidata
         mRtu.Address = Me.numModbusAddr.Value
 
         mRtu.Timeout = 1000
-        serVal = New Integer() {}
-        serData = New Byte() {}
 
-        ' The value read back from register 306 is overwritten by the next assignment.
-        serVal = New Integer() {&HC60C}
-        mRtu.Write_Single_Register(306, serVal(0))
+        mRtu.Write_Single_Register(306, &HC60C)
 
-        serVal = mRtu.Read_Holding_Registers(306, 1)
+        mRtu.Read_Holding_Registers(306, 1)
 
         mRtu.Write_Single_Register(306, 0)
 
-        serVal = New Integer() {&HBAB0}
-        mRtu.Write_Single_Register(306, serVal(0))
+        mRtu.Write_Single_Register(306, &HBAB0)
 
 
         mRtu.Write_Single_Register(306, 0)
 
-        serVal = New Integer() {&HABAC}
-        mRtu.Write_Single_Register(306, serVal(0))
+        mRtu.Write_Single_Register(306, &HABAC)
 
         mRtu.Write_Single_Register(306, 0)
     End Sub
     Private Sub SetKnownWeight()
         Dim serVal As Integer()
-        Dim serData As Byte()
 
         If (mCom.Serial_isOpen) Then
             mCom.Serial_Close()
@@ -287,8 +264,6 @@ Partial Public Class Procedura_guidata
         mRtu.Address = Me.numModbusAddr.Value
 
         mRtu.Timeout = 1000
-        serVal = New Integer() {}
-        serData = New Byte() {}
 
 
         ' Only the first two words of serVal are written, to registers 319 and 320; the third
@@ -299,14 +274,12 @@ Partial Public Class Procedura_guidata
 
         mRtu.Write_Single_Register(306, 0)
 
-        serVal = New Integer() {&HBAB0}
-        mRtu.Write_Single_Register(306, serVal(0))
+        mRtu.Write_Single_Register(306, &HBAB0)
 
 
         mRtu.Write_Single_Register(306, 0)
 
-        serVal = New Integer() {&HABAC}
-        mRtu.Write_Single_Register(306, serVal(0))
+        mRtu.Write_Single_Register(306, &HABAC)
 
         mRtu.Write_Single_Register(306, 0)
     End Sub

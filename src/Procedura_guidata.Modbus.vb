@@ -18,30 +18,28 @@ Partial Public Class Procedura_guidata
     ''' </summary>
     Private Sub loadCfgDefFromFile()
         Try
-            Dim my_ini As String = default_ini
+            SampleNr.Value = CDec(clsINI.INI_LEGGI(default_ini, sezMain, KeySampleNr, ""))
+            decodeCmb(ComboBoxMode, clsINI.INI_LEGGI(default_ini, sezMain, KeyMode, ""))
+            decodeCmb(ComboBoxNoNcOut, clsINI.INI_LEGGI(default_ini, sezMain, KeyNoNcOut, ""))
+            decodeCmb(ComboBoxOutMode, clsINI.INI_LEGGI(default_ini, sezMain, KeyOutMode, ""))
+            decodeCmb(ComboBoxInOutSelect, clsINI.INI_LEGGI(default_ini, sezMain, KeyInOutSelect, ""))
 
-            SampleNr.Value = CDec(clsINI.INI_LEGGI(my_ini, sezMain, KeySampleNr, ""))
-            decodeCmb(ComboBoxMode, clsINI.INI_LEGGI(my_ini, sezMain, KeyMode, ""))
-            decodeCmb(ComboBoxNoNcOut, clsINI.INI_LEGGI(my_ini, sezMain, KeyNoNcOut, ""))
-            decodeCmb(ComboBoxOutMode, clsINI.INI_LEGGI(my_ini, sezMain, KeyOutMode, ""))
-            decodeCmb(ComboBoxInOutSelect, clsINI.INI_LEGGI(my_ini, sezMain, KeyInOutSelect, ""))
+            SenseRatio.Value = CDec(clsINI.INI_LEGGI(default_ini, sezMain, KeySenseRatio, ""))
+            CellFullScale.Value = CDec(clsINI.INI_LEGGI(default_ini, sezMain, KeyCellFullScale, ""))
+            KnownWeight.Value = CDec(clsINI.INI_LEGGI(default_ini, sezMain, KeyKnownWeight, ""))
+            MaxShortWeight.Value = CDec(clsINI.INI_LEGGI(default_ini, sezMain, KeyMaxShortWeight, ""))
+            MinShortWeight.Value = CDec(clsINI.INI_LEGGI(default_ini, sezMain, KeyMinShortWeight, ""))
+            Threshold.Value = CDec(clsINI.INI_LEGGI(default_ini, sezMain, KeyThreshold, ""))
+            DWeight.Value = CDec(clsINI.INI_LEGGI(default_ini, sezMain, KeyDWeight, ""))
 
-            SenseRatio.Value = CDec(clsINI.INI_LEGGI(my_ini, sezMain, KeySenseRatio, ""))
-            CellFullScale.Value = CDec(clsINI.INI_LEGGI(my_ini, sezMain, KeyCellFullScale, ""))
-            KnownWeight.Value = CDec(clsINI.INI_LEGGI(my_ini, sezMain, KeyKnownWeight, ""))
-            MaxShortWeight.Value = CDec(clsINI.INI_LEGGI(my_ini, sezMain, KeyMaxShortWeight, ""))
-            MinShortWeight.Value = CDec(clsINI.INI_LEGGI(my_ini, sezMain, KeyMinShortWeight, ""))
-            Threshold.Value = CDec(clsINI.INI_LEGGI(my_ini, sezMain, KeyThreshold, ""))
-            DWeight.Value = CDec(clsINI.INI_LEGGI(my_ini, sezMain, KeyDWeight, ""))
+            DTime.Value = CDec(clsINI.INI_LEGGI(default_ini, sezMain, KeyDTime, ""))
+            decodeCmb(ComboBoxADCSpeed, clsINI.INI_LEGGI(default_ini, sezMain, KeyADCSpeed, ""))
+            decodeCmb(ComboBoxHysteresis, clsINI.INI_LEGGI(default_ini, sezMain, KeyHysteresis, ""))
 
-            DTime.Value = CDec(clsINI.INI_LEGGI(my_ini, sezMain, KeyDTime, ""))
-            decodeCmb(ComboBoxADCSpeed, clsINI.INI_LEGGI(my_ini, sezMain, KeyADCSpeed, ""))
-            decodeCmb(ComboBoxHysteresis, clsINI.INI_LEGGI(my_ini, sezMain, KeyHysteresis, ""))
+            CANAddr.Value = CDec(clsINI.INI_LEGGI(default_ini, sezMain, keyCANAddr, ""))
+            decodeCmb(ComboBoxCANBaud, clsINI.INI_LEGGI(default_ini, sezMain, keyCANBaud, ""))
 
-            CANAddr.Value = CDec(clsINI.INI_LEGGI(my_ini, sezMain, keyCANAddr, ""))
-            decodeCmb(ComboBoxCANBaud, clsINI.INI_LEGGI(my_ini, sezMain, keyCANBaud, ""))
-
-            decodeCmb(ComboBoxMeasureUnit, clsINI.INI_LEGGI(my_ini, sezMain, KeyMeasureUnit, ""))
+            decodeCmb(ComboBoxMeasureUnit, clsINI.INI_LEGGI(default_ini, sezMain, KeyMeasureUnit, ""))
 
         Catch ex As Exception
             visualizzaMsgErrore(My.Resources.ErrLoadFileDef, ex)
@@ -331,13 +329,10 @@ Partial Public Class Procedura_guidata
             mRtu.Modbus_setSerial(mCom)
             mRtu.nRetry = 3
             mRtu.Address = CInt(numModbusAddr.Value)
-            mRtu.Timeout = 300
             Dim regs() As Integer = {}
-            ' Only this timeout is in effect for the reads below.
             mRtu.Timeout = 600
 
             ' legge da 309 a 324
-            ReDim regs(15)
             ' regs(k) holds register 309+k. Register 311 (regs(2)) is skipped, and the floats
             ' start at 315 (regs(6)), 317, 319, 321 and 323.
             regs = mRtu.Read_Holding_Registers(309, 16)
@@ -357,7 +352,6 @@ Partial Public Class Procedura_guidata
             MinShortWeight.Value = CDec(getFloat(regs, 14))
 
             ' legge da 325 a 331
-            ReDim regs(6)
             ' Registers 325..331: floats at 325 and 327, delta time at 329, ADC code at 330,
             ' hysteresis at 331.
             regs = mRtu.Read_Holding_Registers(325, 7)
@@ -394,7 +388,6 @@ Partial Public Class Procedura_guidata
             End If
 
             ' canopen
-            ReDim regs(1)
             regs = mRtu.Read_Holding_Registers(10, 2)
             If regs.Length = 0 Then
                 rcvModbusError(Nothing)
@@ -511,7 +504,6 @@ Partial Public Class Procedura_guidata
                 visualizzaMsg(My.Resources.CambioParModbus)
                 txtStato.Text = My.Resources.StNonConnesso
                 stato = 1
-                txtStato.Text = My.Resources.StNonConnesso
                 btnAvanti.Enabled = False
                 btnIndietro.Enabled = False
                 nuovaTab()
@@ -527,7 +519,6 @@ Partial Public Class Procedura_guidata
             ProgressBarWith.Value = 20
 
             Dim regs() As Integer = {}
-            ReDim regs(2)
             ' Registers 302..305: the raw ADC value, a signed 16-bit integer, and the net weight
             ' as a float in the last two.
             regs = mRtu.Read_Holding_Registers(302, 4)

@@ -233,18 +233,13 @@ Partial Public Class Procedura_guidata
         mRtu.Address = numModbusAddr.Value
         mRtu.Timeout = 1000
         Dim reply() As Int32 = {}
-        Dim requestArray() As Byte = {}
-        ReDim reply(2)
         ' Registers 319 and 320 are read together and decoded as a single float.
         reply = mRtu.Read_Holding_Registers(319, 2)
         NumericUpDownKnownWeight.Value = getFloat(reply, 0)
     End Sub
     Private Sub showStatoConnesso()
-        Dim str As String
-
         txtStato.Text = My.Resources.StConnesso
-        str = String.Format("{0}", fw)
-        txtStato.Text = txtStato.Text & str
+        txtStato.Text = txtStato.Text & String.Format("{0}", fw)
     End Sub
     Private Sub showStatoDisconnesso()
         txtStato.Text = My.Resources.StNonConnesso
@@ -264,9 +259,7 @@ Partial Public Class Procedura_guidata
     ''' the loop early, at 2400 baud with no parity at address 1, and leaves that port open.
     ''' </summary>
     Private Function ricercaOffline() As Boolean
-        Dim s() As String = {}
-
-        s = mCom.Get_Serial
+        Dim s() As String = mCom.Get_Serial
         Array.Sort(s)
         Array.Reverse(s)
 
@@ -322,7 +315,6 @@ Partial Public Class Procedura_guidata
             'per ogni stringa della lista di valori
             ra_index = 0
             ra_newAddr = False
-            nvalues = 0
             For i = 0 To ra_values.Length - 1
                 'ricavo gli indirizzi
                 r = ra_values(i)
