@@ -241,15 +241,12 @@ Partial Public Class Procedura_guidata
     ''' and 0.
     ''' </summary>
     Private Function getFloat(ByRef reply() As Integer, ByVal ind As Integer) As Single
-        Dim strings(3) As Byte
-        strings(0) = 0
-        strings(1) = CByte(reply(ind + 1) \ 256)
-        strings(2) = 0
-        strings(3) = 0
-        strings(0) = CByte(reply(ind + 1) Mod 256)
-        strings(3) = CByte(reply(ind + 0) \ 256)
-        strings(2) = CByte(reply(ind + 0) Mod 256)
-        Return BitConverter.ToSingle(strings, 0)
+        Dim bytes(3) As Byte
+        bytes(1) = CByte(reply(ind + 1) \ 256)
+        bytes(0) = CByte(reply(ind + 1) Mod 256)
+        bytes(3) = CByte(reply(ind + 0) \ 256)
+        bytes(2) = CByte(reply(ind + 0) Mod 256)
+        Return BitConverter.ToSingle(bytes, 0)
     End Function
 
     ''' <summary>
@@ -257,9 +254,9 @@ Partial Public Class Procedura_guidata
     ''' 16256 at ind and 0 at ind+1.
     ''' </summary>
     Private Sub setFloat(ByRef reply() As Integer, ByVal ind As Integer, ByVal s As Single)
-        Dim strings() As Byte = BitConverter.GetBytes(s)
-        reply(ind + 1) = strings(1) * 256 + strings(0)
-        reply(ind + 0) = strings(3) * 256 + strings(2)
+        Dim bytes() As Byte = BitConverter.GetBytes(s)
+        reply(ind + 1) = bytes(1) * 256 + bytes(0)
+        reply(ind + 0) = bytes(3) * 256 + bytes(2)
     End Sub
 
     ' invia il messaggio di errore e chiude la porta seriale 

@@ -70,14 +70,13 @@ Partial Public Class Procedura_guidata
         wkdir = clsINI.INI_LEGGI(inifile, sezGenerale, keyWkDir, "")
     End Sub
 
-    Private Sub cambiaLingua(ByVal b As Boolean)
+    Private Sub cambiaLingua(ByVal showRestartNotice As Boolean)
         Dim sel As New frmSelezioneLinguaggio(cult)
 
         If sel.ShowDialog() = DialogResult.OK Then
             clsINI.INI_SCRIVI(inifile, sezGenerale, keyLang, sel.cult)
-            ' The language is saved either way. b only controls whether the restart notice is
-            ' shown.
-            If b Then
+            ' The language is saved either way; showRestartNotice only decides the notice.
+            If showRestartNotice Then
                 visualizzaMsg(My.Resources.avvertimentoRestart)
             End If
         End If
@@ -678,36 +677,36 @@ Partial Public Class Procedura_guidata
             openFileDialog1.Filter = "(*.zcsg) | *.zcsg"
 
             If openFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-                Dim savefilename As String
-                savefilename = openFileDialog1.FileName
+                Dim filename As String
+                filename = openFileDialog1.FileName
 
                 ' A missing key reads as "", and CDec or CInt then throws. A value outside a
                 ' control's Minimum or Maximum also throws. Either way the catch shows an error,
                 ' and fields already assigned keep their new values.
-                SampleNr.Value = CDec(clsINI.INI_LEGGI(savefilename, sezMain, KeySampleNr, ""))
-                decodeCmb(ComboBoxMode, clsINI.INI_LEGGI(savefilename, sezMain, KeyMode, ""))
-                decodeCmb(ComboBoxNoNcOut, clsINI.INI_LEGGI(savefilename, sezMain, KeyNoNcOut, ""))
-                decodeCmb(ComboBoxOutMode, clsINI.INI_LEGGI(savefilename, sezMain, KeyOutMode, ""))
-                decodeCmb(ComboBoxInOutSelect, clsINI.INI_LEGGI(savefilename, sezMain, KeyInOutSelect, ""))
+                SampleNr.Value = CDec(clsINI.INI_LEGGI(filename, sezMain, KeySampleNr, ""))
+                decodeCmb(ComboBoxMode, clsINI.INI_LEGGI(filename, sezMain, KeyMode, ""))
+                decodeCmb(ComboBoxNoNcOut, clsINI.INI_LEGGI(filename, sezMain, KeyNoNcOut, ""))
+                decodeCmb(ComboBoxOutMode, clsINI.INI_LEGGI(filename, sezMain, KeyOutMode, ""))
+                decodeCmb(ComboBoxInOutSelect, clsINI.INI_LEGGI(filename, sezMain, KeyInOutSelect, ""))
 
-                SenseRatio.Value = CDec(clsINI.INI_LEGGI(savefilename, sezMain, KeySenseRatio, ""))
-                CellFullScale.Value = CDec(clsINI.INI_LEGGI(savefilename, sezMain, KeyCellFullScale, ""))
-                KnownWeight.Value = CDec(clsINI.INI_LEGGI(savefilename, sezMain, KeyKnownWeight, ""))
-
-
-                MaxShortWeight.Value = CDec(clsINI.INI_LEGGI(savefilename, sezMain, KeyMaxShortWeight, ""))
-                MinShortWeight.Value = CDec(clsINI.INI_LEGGI(savefilename, sezMain, KeyMinShortWeight, ""))
-                Threshold.Value = CDec(clsINI.INI_LEGGI(savefilename, sezMain, KeyThreshold, ""))
-                DWeight.Value = CDec(clsINI.INI_LEGGI(savefilename, sezMain, KeyDWeight, ""))
-                DTime.Value = CDec(clsINI.INI_LEGGI(savefilename, sezMain, KeyDTime, ""))
+                SenseRatio.Value = CDec(clsINI.INI_LEGGI(filename, sezMain, KeySenseRatio, ""))
+                CellFullScale.Value = CDec(clsINI.INI_LEGGI(filename, sezMain, KeyCellFullScale, ""))
+                KnownWeight.Value = CDec(clsINI.INI_LEGGI(filename, sezMain, KeyKnownWeight, ""))
 
 
-                decodeCmb(ComboBoxADCSpeed, clsINI.INI_LEGGI(savefilename, sezMain, KeyADCSpeed, ""))
-                decodeCmb(ComboBoxHysteresis, clsINI.INI_LEGGI(savefilename, sezMain, KeyHysteresis, ""))
+                MaxShortWeight.Value = CDec(clsINI.INI_LEGGI(filename, sezMain, KeyMaxShortWeight, ""))
+                MinShortWeight.Value = CDec(clsINI.INI_LEGGI(filename, sezMain, KeyMinShortWeight, ""))
+                Threshold.Value = CDec(clsINI.INI_LEGGI(filename, sezMain, KeyThreshold, ""))
+                DWeight.Value = CDec(clsINI.INI_LEGGI(filename, sezMain, KeyDWeight, ""))
+                DTime.Value = CDec(clsINI.INI_LEGGI(filename, sezMain, KeyDTime, ""))
 
-                CANAddr.Value = CDec(clsINI.INI_LEGGI(savefilename, sezMain, keyCANAddr, ""))
-                decodeCmb(ComboBoxCANBaud, clsINI.INI_LEGGI(savefilename, sezMain, keyCANBaud, ""))
-                decodeCmb(ComboBoxMeasureUnit, clsINI.INI_LEGGI(savefilename, sezMain, KeyMeasureUnit, ""))
+
+                decodeCmb(ComboBoxADCSpeed, clsINI.INI_LEGGI(filename, sezMain, KeyADCSpeed, ""))
+                decodeCmb(ComboBoxHysteresis, clsINI.INI_LEGGI(filename, sezMain, KeyHysteresis, ""))
+
+                CANAddr.Value = CDec(clsINI.INI_LEGGI(filename, sezMain, keyCANAddr, ""))
+                decodeCmb(ComboBoxCANBaud, clsINI.INI_LEGGI(filename, sezMain, keyCANBaud, ""))
+                decodeCmb(ComboBoxMeasureUnit, clsINI.INI_LEGGI(filename, sezMain, KeyMeasureUnit, ""))
 
                 stato = 9
                 nuovaTab()
