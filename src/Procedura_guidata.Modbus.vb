@@ -62,7 +62,7 @@ Partial Public Class Procedura_guidata
     ''' </summary>
     Private Sub setUnsignedLong(ByRef reply() As Integer, ByVal ind As Integer, ByVal v As ULong)
         reply(ind) = CInt(v \ 65536) ' modbus register are 16bit therefore 1 countain the MSBits
-        reply(ind + 1) = CInt(CDec(v) Mod 65536)
+        reply(ind + 1) = CInt(v Mod 65536)
     End Sub
 
     '

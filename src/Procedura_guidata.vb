@@ -106,7 +106,7 @@ Partial Public Class Procedura_guidata
     ''' 8) = &amp;H12.
     ''' </summary>
     Private Function Right_Shift(ByVal valore As UInt32, ByVal nr_bit As Integer) As UInt32
-        Return valore \ ((2 ^ nr_bit))
+        Return valore \ (2 ^ nr_bit)
     End Function
     Private Function Left_Shift(ByVal valore As UInt32, ByVal nr_bit As Integer) As UInt32
         ' CUInt throws OverflowException when the product exceeds UInt32.MaxValue, so high bits
@@ -518,9 +518,7 @@ Partial Public Class Procedura_guidata
         vals = vals.Substring(vals.IndexOf(",") + 1)
 
 
-        ' The first field serves both as the baud item index and, through bindex, as the value
-        ' restored to the combo box.
-        baud = cmbModbusBaud.Items(Integer.Parse(indstr_p))
+        baud = cmbModbusBaud.Items(bindex)
         baud = baud.Substring(0, baud.IndexOf(" "))
 
         indstr_p = vals.Substring(0, vals.IndexOf(","))
