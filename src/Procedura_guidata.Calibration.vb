@@ -100,7 +100,7 @@ Partial Public Class Procedura_guidata
         End Try
     End Sub
 
-    Private Sub Timer2_Tick_1(sender As System.Object, e As System.EventArgs) Handles Timer2.Tick
+    Private Sub Timer2_Tick(sender As System.Object, e As System.EventArgs) Handles Timer2.Tick
         Timer2_action()
     End Sub
 
@@ -283,24 +283,6 @@ Partial Public Class Procedura_guidata
 
         mRtu.Write_Single_Register(306, 0)
     End Sub
-    Private Sub ButtonResetContatori_Click(sender As System.Object, e As System.EventArgs)
-        Timer4.Stop()
-        Try
-            GetTareFLASH()
-        Catch ex As Exception
-            sendModbusError(ex, True)
-        End Try
-        Timer4.Start()
-    End Sub
-    Private Sub Button1_Click(sender As System.Object, e As System.EventArgs)
-        Timer4.Stop()
-        Try
-            GetFullScaleFLASH()
-        Catch ex As Exception
-            sendModbusError(ex, True)
-        End Try
-        Timer4.Start()
-    End Sub
     Private Sub ButtonGetTareFLASHUNKNOWN_Click(sender As System.Object, e As System.EventArgs) Handles ButtonGetTareFLASHUNKNOWN.Click
         Timer4.Stop()
         Try
@@ -438,7 +420,7 @@ Partial Public Class Procedura_guidata
         Timer4.Start()
         nuovaTab()
     End Sub
-    Private Sub Btn_InviaCfg_Click_1(sender As System.Object, e As System.EventArgs) Handles Btn_InviaCfg.Click
+    Private Sub Btn_InviaCfg_Click(sender As System.Object, e As System.EventArgs) Handles Btn_InviaCfg.Click
         If offline Then
             If Not ricercaOffline() Then
                 stato = 6

@@ -344,10 +344,6 @@ Partial Public Class Procedura_guidata
         End If
     End Sub
 
-    Private Sub Timer2_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Timer2_action()
-    End Sub
-
 
     Private Function checkConnected(ByVal com As String, ByVal baud As Integer, ByVal p As Integer, ByVal addr As Integer) As Boolean
 
